@@ -8,37 +8,33 @@ Public Class frmMainTests
         {"What is a number greater than 50?", "51"},
         {"What is (9 - 5) * (2 * (4 - 3)?", "8"}}
 
-    ' Clicks a button of the form; a message box it opens is read and closed, with the answer's colour meanwhile.
-    Private Function Click(ByVal form As frmMain, ByVal name As String) As String
+    ' Runs act; the first form it opens beside skip is read by read and closed, from a timer while act waits on it.
+    Private Function ReadAndClose(ByVal skip As Form, ByVal read As Func(Of Form, String), ByVal act As Action) As String
         Dim seen As String = ""
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
-                                   Dim box = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f IsNot form)
-                                   If box Is Nothing Then Return
+                                   Dim opened = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f IsNot skip)
+                                   If opened Is Nothing Then Return
                                    timer.Stop()
-                                   seen = box.Text & " " & form.Controls("txtAnswer").ForeColor.Name
-                                   box.Close()
+                                   seen = read(opened)
+                                   opened.Close()
                                End Sub
         timer.Start()
-        CType(form.Controls(name), Button).PerformClick()
+        act()
         timer.Dispose()
         Return seen
     End Function
 
+    ' Clicks a button of the form; a message box it opens is read and closed, with the answer's colour meanwhile.
+    Private Function Click(ByVal form As frmMain, ByVal name As String) As String
+        Return ReadAndClose(form, Function(box) box.Text & " " & form.Controls("txtAnswer").ForeColor.Name,
+                            Sub() CType(form.Controls(name), Button).PerformClick())
+    End Function
+
     <Fact>
     Public Sub StartOpensTheQuizWithAQuestion()
-        Dim shown As String = Nothing
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   Dim form = Application.OpenForms.OfType(Of frmMain).FirstOrDefault()
-                                   If form Is Nothing Then Return
-                                   timer.Stop()
-                                   shown = form.Text & "|" & form.Controls("lblQuestion").Text & "|" & form.Controls("txtAnswer").Text
-                                   form.Close()
-                               End Sub
-        timer.Start()
-        GetType(frmMain).Assembly.EntryPoint.Invoke(Nothing, {New String() {}})
-        timer.Dispose()
+        Dim shown = ReadAndClose(Nothing, Function(form) form.Text & "|" & form.Controls("lblQuestion").Text & "|" & form.Controls("txtAnswer").Text,
+                                 Sub() GetType(frmMain).Assembly.EntryPoint.Invoke(Nothing, {New String() {}}))
         Dim parts = shown.Split("|"c)
         Assert.Equal("Quiz Game!", parts(0))
         Assert.Contains(parts(1), answers.Keys)
