@@ -28,7 +28,6 @@ Public Class frmMain
     Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
 
         ' Generate new question
-        Dim question As String = ""
         ' Rnd is below 1, so this yields 0 to 4; Rnd 0.99 gives Int(4.95) = 4.
         questionNumber = Int(5 * Rnd())
 
